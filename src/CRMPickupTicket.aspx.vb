@@ -1031,7 +1031,7 @@ Partial Public Class CRMPickupTicket
         Dim _Details As DataTable
         _Details = _crmBll.GetGroupDetails(CInt(ddlGroup.SelectedValue))
         If Not IsNothing(_Details) And _Details.Rows.Count > 0 Then
-            FillDepartments(_Details.Rows(0)("GR_CODE"))
+            FillDepartments(_Details.Rows(0)("SG_CODE"))
         End If
         FillNatureOfIssue(ddlGroup.SelectedValue)
         FillAgents(ddlGroup.SelectedValue)

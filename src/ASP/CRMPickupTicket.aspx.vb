@@ -6,6 +6,7 @@ Namespace ASP
 <System.Runtime.CompilerServices.CompilerGlobalScope()>
 Public Class crm_crmpickupticket_aspx
     Inherits Global.CRMPickupTicket
+    Implements System.Web.SessionState.IRequiresSessionState
 
     ''' <summary>
     ''' These shared fields are filled by the first instance constructed in the application domain.
