@@ -144,7 +144,7 @@ case "$1" in
         start
         dotnet build "$ROOT/tests/Tests.vbproj" -nologo -v:q
         packages="$(dotnet nuget locals global-packages --list | sed 's/^[^:]*: *//')"
-        mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" "$ROOT/tests/bin/Tests.dll" -noshadow
+        mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" "$ROOT/tests/bin/Tests.dll" -appdomains required
         ;;
     *) echo "usage: bash run.sh start|stop|test" >&2; exit 2 ;;
 esac
