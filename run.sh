@@ -118,7 +118,7 @@ CONF
     nginx -c "$RUN/nginx.conf" > "$RUN/nginx/nginx.log" 2>&1 &
     echo $! > "$RUN/nginx.pid"
     for i in $(seq 1 60); do
-        curl -s -o /dev/null http://127.0.0.1:8080/Login.aspx && return 0
+        curl -sf -o /dev/null http://127.0.0.1:8080/Login.aspx && return 0
         sleep 1
     done
     echo "the site did not answer; see $RUN/fastcgi.log" >&2

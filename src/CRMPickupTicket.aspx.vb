@@ -1056,6 +1056,7 @@ Partial Public Class CRMPickupTicket
                     _genFun.RunScript(Me, "ShowError('Info','Data Saved Successfully')", False)
                     LoadTicketNotes()
                     txtNotes.Text = String.Empty
+                    hdnNoteId.Value = 0
                 Else
                     _genFun.RunScript(Me, "ShowError('Error','There is an Error')", False)
                 End If
