@@ -39,7 +39,7 @@ database() {
     pg_lsclusters -h | grep -q '^15 *main' || pg_createcluster 15 main >/dev/null
     pg_lsclusters -h | grep -q '^15 *main.*online' || pg_ctlcluster 15 main start
     su postgres -c "psql -q -v ON_ERROR_STOP=1" <<'SQL'
-drop database if exists crm;
+drop database if exists crm with (force);
 do $$ begin if not exists (select from pg_roles where rolname = 'crm') then create role crm login password 'crm'; end if; end $$;
 create database crm owner crm;
 SQL
