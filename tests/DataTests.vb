@@ -16,9 +16,9 @@ Public Class DataTests
 
     <Fact>
     Public Sub UpdateLeavesNoNatureAndNoAgentEmpty()
-        Assert.True(crm.UpdateTicketStaus(New CrmTickets With {.CT_SLNO = "KH10000008", .MH_CODE = "KH", .CP_CODE = 1, .GR_CODE = 22,
+        Assert.True(crm.UpdateTicketStaus(New CrmTickets With {.CT_SLNO = "KH10000006", .MH_CODE = "KH", .CP_CODE = 1, .GR_CODE = 22,
             .PFOP_SLNO = 0, .SG_CODE = 2, .TSC_ID = 3, .US_CODE = "ADMIN", .AgentUserCode = ""}))
-        Assert.Equal("KH|1|22||2|3||ADMIN", Site.Scalar("select concat(mh_code, '|', cp_code, '|', gr_code, '|', pfop_slno, '|', sg_code, '|', tsc_id, '|', ctc_agentuscode, '|', us_code) from crm_ticket where ct_slno = 'KH10000008'"))
+        Assert.Equal("KH|1|22||2|3||ADMIN", Site.Scalar("select concat(mh_code, '|', cp_code, '|', gr_code, '|', pfop_slno, '|', sg_code, '|', tsc_id, '|', ctc_agentuscode, '|', us_code) from crm_ticket where ct_slno = 'KH10000006'"))
     End Sub
 
     <Fact>
