@@ -103,7 +103,7 @@ http {
         listen 127.0.0.1:8080;
         root $ROOT/src;
         location = /jqueryui/js/jquery-1.9.0.js { alias $ROOT/node_modules/jquery/jquery.js; }
-        location /store/ { alias $STORE/; }
+        location ^~ /store/ { alias $STORE/; }
         location ~ \.(png|ico|css)\$ { try_files \$uri =404; }
         location / {
             fastcgi_split_path_info ^(.+\.aspx)(/.*)\$;

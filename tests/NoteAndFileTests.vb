@@ -51,16 +51,17 @@ Public Class NoteAndFileTests
     Public Sub AFileIsUploadedListedOpenedAndDeleted()
         Dim site As New Site("ADMIN")
         site.Open("KH10000004")
-        Dim bytes As Byte() = {37, 80, 68, 70, 45, 49, 46, 52, 10, 0, 255}
-        Dim number As String = Regex.Match(Upload(site, bytes, "lab report.pdf", "pdf"), """value"":""(\d+)""").Groups(1).Value
+        Dim bytes As Byte() = {137, 80, 78, 71, 13, 10, 26, 10, 0, 255}
+        Dim number As String = Regex.Match(Upload(site, bytes, "lab scan.png", "png"), """value"":""(\d+)""").Groups(1).Value
         Dim stored As String = StoredFiles().Single()
-        Assert.EndsWith("_labreport.pdf.pdf", stored)
+        Assert.EndsWith("_labscan.png.png", stored)
         Assert.Equal(bytes, File.ReadAllBytes(stored))
 
         site.Click("btnUpload")
         Dim link As String = Regex.Match(site.Html, "<a href=([^>]*)>").Groups(1).Value
         Assert.Equal(Site.Root & "/store/PatientDocs/P1002/CRMTickets/" & Path.GetFileName(stored), link)
         Assert.Equal(bytes, site.GetBytes(link))
+        Assert.NotEmpty(site.GetBytes(Site.Root & "/img/pngs.png"))
         Assert.Contains("data-slno=" & number & ">", site.Html)
 
         site.PageMethod("DeleteImage", "{""imageName"":""" & Path.GetFileName(stored) & """,""ptno"":""P1002"",""vpath"":"""",""attslno"":""" & number & """}")
