@@ -15,10 +15,10 @@ Partial Public Class CRMPickupTicket
     Dim _genFun As New GenFunction()
     Dim _crmBll As New CrmBLL()
     Public sAllowedTypes As String
-    Public Shared TicketSlNo As String
-    Public Shared _newTktSlNo As String
-    Public Shared prevTktSlNo As String
-    Public Shared nxtTktSlNo As String
+    Public TicketSlNo As String
+    Public _newTktSlNo As String
+    Public prevTktSlNo As String
+    Public nxtTktSlNo As String
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not Page.IsPostBack Then
@@ -47,7 +47,8 @@ Partial Public Class CRMPickupTicket
             End Try
         Else
 
-            hdnTicketSlno.Value = TicketSlNo
+            TicketSlNo = hdnTicketSlno.Value
+            _newTktSlNo = TicketSlNo
 
         End If
         RemoveCKEditorControls()
@@ -269,13 +270,14 @@ Partial Public Class CRMPickupTicket
             usermenudetails = menuLogic.GetUserMenuData(Session("HoCode"), Session("UserCode"), Session("UserName"), "CM", "E", "")
             Dim _dtNotes As New DataTable
             Dim sb As New System.Text.StringBuilder
+            Dim sanitizer As New Ganss.Xss.HtmlSanitizer()
             _dtNotes = _crmBll.GetTicketNotes(TicketSlNo, 0)
             If Not IsNothing(_dtNotes) And _dtNotes.Rows.Count > 0 Then
                 divSavedNotes.Style.Remove("display")
                 For x As Integer = 0 To _dtNotes.Rows.Count - 1
                     sb.AppendLine("<div id='divNotes' class='LGBorder LGShadow TktNotes' style='color:black;'>")
                     sb.AppendLine("<span id='spnNotes'>")
-                    sb.AppendLine("" & _dtNotes.Rows(x)("CNC_NOTES") & "")
+                    sb.AppendLine("" & sanitizer.Sanitize(_dtNotes.Rows(x)("CNC_NOTES").ToString()) & "")
                     sb.AppendLine("</span>")
                     sb.AppendLine("<span  id='spnName' style='margin-left:65%;'>")
                     sb.AppendLine("" & _dtNotes.Rows(x)("USC_NAME") & "")
@@ -389,6 +391,7 @@ Partial Public Class CRMPickupTicket
                     lblDate.InnerText = LoadDate(dtTicketdetails.Rows(0)("TSD_DATE"))
                 End If
                 divTicketNo.InnerText = TicketSlNo
+                hdnTicketSlno.Value = TicketSlNo
                 LoadTicketNotes()
                 LoadAttachments()
             End If
@@ -457,6 +460,8 @@ Partial Public Class CRMPickupTicket
     <WebMethod()> _
     Public Shared Function DeleteTicketNotes(ByVal TktSlNo As String, ByVal NoteSlNo As Integer) As Boolean
         Try
+            Dim usermenudetails As DataTable = New MenuBLL().GetUserMenuData(HttpContext.Current.Session("HoCode"), HttpContext.Current.Session("UserCode"), HttpContext.Current.Session("UserName"), "CM", "E", "")
+            If usermenudetails.Select("CMENU_UNIQUEID='ALLOW_DELETE_NOTES'").Count() = 0 Then Return False
             Dim ticketNote As New CrmTicketNotes
             ticketNote.NotesID = NoteSlNo
             ticketNote.TicketSlNo = TktSlNo
@@ -615,7 +620,7 @@ Partial Public Class CRMPickupTicket
         Dim pits As String = ""
         pits = tktSlno.Substring(2, 8)
         Dim nextNo As String = ""
-        nextNo = CStr(CInt(pits) + 1)
+        nextNo = CStr(CInt(pits) + 1).PadLeft(pits.Length, "0"c)
         pits = nextNo
         Dim noLength As Integer = nextNo.Length
         pits = Session("HoCode") & pits
@@ -626,7 +631,7 @@ Partial Public Class CRMPickupTicket
         Dim pits As String = ""
         pits = tktSlno.Substring(2, 8)
         Dim prevNo As String = ""
-        prevNo = CStr(CInt(pits) - 1)
+        prevNo = CStr(CInt(pits) - 1).PadLeft(pits.Length, "0"c)
         pits = prevNo
         pits = Session("HoCode") & pits
         Return pits
@@ -749,7 +754,7 @@ Partial Public Class CRMPickupTicket
         LoadAttachments()
         Dim updPath As String = Server.MapPath("Temp/")
         Dim extension As String = ""
-        Dim filepaths As String() = Directory.GetFiles(updPath)
+        Dim filepaths As String() = Directory.GetFiles(updPath, hdnPatId.Value.Trim & "_*")
         Dim FilePath As String
         For Each FilePath In filepaths
             File.Delete(FilePath)
@@ -778,7 +783,7 @@ Partial Public Class CRMPickupTicket
     End Function
 
     <WebMethod()> _
-    Public Shared Function UploadImage(ByVal data As String, ByVal ext As String, ByVal filereal As String, ByVal ptno As String, ByVal ptname As String) As Dictionary(Of String, String)
+    Public Shared Function UploadImage(ByVal data As String, ByVal ext As String, ByVal filereal As String, ByVal ptno As String, ByVal ptname As String, ByVal TktSlNo As String) As Dictionary(Of String, String)
         Dim _genFun As New GenFunction()
         Dim imags As String = ""
         Dim bytes As Byte() = System.Convert.FromBase64String(data)
@@ -865,7 +870,7 @@ Partial Public Class CRMPickupTicket
                         Dim _attachment As New crmTicketAttachments
                         _attachment.CAC_FILENAME = filename & "." & ext
                         _attachment.CAC_FILETYPE = ext
-                        _attachment.CT_SLNO = TicketSlNo
+                        _attachment.CT_SLNO = TktSlNo
                         Dim result As String
                         result = New Cylaza.Sysatro.CAS.Domain.CrmBLL().InsertAttachment(_attachment)
                         If TypeOf result Is String Then
@@ -882,7 +887,7 @@ Partial Public Class CRMPickupTicket
             End If
         Catch ex As Exception
             _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
-            upl.Add("vale", "")
+            upl.Add("value", "")
 
             Return upl
         Finally
@@ -913,12 +918,13 @@ Partial Public Class CRMPickupTicket
             mkdResponse.Close()
         Catch ex As System.Net.WebException
             Dim errResponse As FtpWebResponse = ex.Response
-            If errResponse.StatusCode = FtpStatusCode.ActionNotTakenFileUnavailable Then
+            If errResponse IsNot Nothing AndAlso errResponse.StatusCode = FtpStatusCode.ActionNotTakenFileUnavailable Then
                 Return True
             Else
-                errResponse.Close()
+                If errResponse IsNot Nothing Then errResponse.Close()
                 Dim _genFun As New GenFunction
                 _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+                Return False
             End If
 
         End Try
@@ -950,10 +956,11 @@ Partial Public Class CRMPickupTicket
                 fs.Dispose()
             End Using
             ftpRequest.ContentLength = data.Length
-            Dim requestStream As Stream = ftpRequest.GetRequestStream()
-            requestStream.Write(data, 0, data.Length)
-            requestStream.Close()
+            Using requestStream As Stream = ftpRequest.GetRequestStream()
+                requestStream.Write(data, 0, data.Length)
+            End Using
             Dim uploadResponse As FtpWebResponse = ftpRequest.GetResponse()
+            uploadResponse.Close()
             If (New FileInfo(filename).Exists) = True Then
                 File.Delete(filename)
             End If
@@ -1018,11 +1025,13 @@ Partial Public Class CRMPickupTicket
         Catch ex As WebException
             _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
             Dim errResponse As FtpWebResponse = ex.Response
-            If errResponse.StatusCode = FtpStatusCode.ActionNotTakenFileUnavailable Then
+            If errResponse IsNot Nothing AndAlso errResponse.StatusCode = FtpStatusCode.ActionNotTakenFileUnavailable Then
+                Call New Cylaza.Sysatro.CAS.Domain.CrmBLL().DeleteImage(attslno, imageName)
                 Return "Success"
-            Else
+            ElseIf errResponse IsNot Nothing Then
                 errResponse.Close()
             End If
+            Return ""
         Finally
         End Try
         Return "Success"
@@ -1045,6 +1054,14 @@ Partial Public Class CRMPickupTicket
                 Exit Sub
             End If
             ticketNote.NotesID = CInt(hdnNoteId.Value)
+            If ticketNote.NotesID <> 0 Then
+                Dim usermenudetails As DataTable = New MenuBLL().GetUserMenuData(Session("HoCode"), Session("UserCode"), Session("UserName"), "CM", "E", "")
+                Dim _dtNote As DataTable = _crmBll.GetTicketNotes(TicketSlNo, ticketNote.NotesID)
+                If usermenudetails.Select("CMENU_UNIQUEID='ALLOW_EDIT_EVERYONES_NOTES'").Count() = 0 AndAlso (usermenudetails.Select("CMENU_UNIQUEID='ALLOW_EDIT_THEIR_OWN_NOTES'").Count() = 0 OrElse _dtNote.Rows.Count = 0 OrElse _dtNote.Rows(0)("US_CODE") <> Session("UserCode")) Then
+                    _genFun.RunScript(Me, "ShowError('Error','There is an Error')", False)
+                    Exit Sub
+                End If
+            End If
             ticketNote.TicketSlNo = TicketSlNo
             ticketNote.TicketNotes = txtNotes.Text
             ticketNote.UserCode = Session("UserCode")
@@ -1112,7 +1129,8 @@ Partial Public Class CRMPickupTicket
     Protected Sub btnNext_Click(sender As Object, e As ImageClickEventArgs) Handles btnNext.Click
         Try
             nxtTktSlNo = _newTktSlNo
-            Do
+            Dim lastTktSlNo As String = _crmBll.GetLastTicketSlno(Session("HoCode"))
+            Do While nxtTktSlNo < lastTktSlNo
                 nxtTktSlNo = GetNextTicketSlno(nxtTktSlNo)
                 Dim dtTicketdetails As DataTable
                 dtTicketdetails = _crmBll.GetTicketDetails("", nxtTktSlNo, "")
@@ -1131,8 +1149,8 @@ Partial Public Class CRMPickupTicket
     Protected Sub btnPrevious_Click(sender As Object, e As ImageClickEventArgs) Handles btnPrevious.Click
         Try
             prevTktSlNo = _newTktSlNo
-
-            Do
+            Dim firstTktSlNo As String = _crmBll.GetFirstTicketSlno(Session("HoCode"))
+            Do While prevTktSlNo > firstTktSlNo
 
                 prevTktSlNo = GetPreviousTicketSlno(prevTktSlNo)
                 Dim dtTicketdetails As DataTable

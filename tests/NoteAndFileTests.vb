@@ -32,14 +32,21 @@ Public Class NoteAndFileTests
         agent.Open("KH10000001")
         Assert.Equal({own.ToString()}, Regex.Matches(agent.Html, "data-slno='(\d+)'[^>]*class='NewButton editbtn'").Cast(Of Match).Select(Function(m) m.Groups(1).Value).ToArray())
         Assert.DoesNotContain("NewButton delbtn", agent.Html)
+        ' The rights hold on the server too: AGENT1 deletes no note and edits only its own.
+        Assert.Equal("{""d"":false}", agent.PageMethod("DeleteTicketNotes", "{""TktSlNo"":""KH10000001"",""NoteSlNo"":" & own & "}"))
+        Dim other As Integer = Site.Scalar("select cn_nid from crm_ticket_notes where ct_slno = 'KH10000001' and us_code = 'ADMIN'")
+        agent.Click("btSave", New Dictionary(Of String, String) From {{"txtNotes", "Changed by AGENT1."}, {"hdnNoteId", other.ToString()}})
+        agent.Click("btSave", New Dictionary(Of String, String) From {{"txtNotes", "Sent to billing for correction. Corrected."}, {"hdnNoteId", own.ToString()}})
+        Assert.Equal("Called the patient; the duplicate line is confirmed.|Sent to billing for correction. Corrected.",
+                     Site.Scalar("select string_agg(cnc_notes, '|' order by cn_nid) from crm_ticket_notes where ct_slno = 'KH10000001' and cnc_cancel = 'N'"))
         Dim admin As New Site("ADMIN")
         admin.Open("KH10000001")
         Assert.Equal(2, Regex.Matches(admin.Html, "NewButton editbtn").Count)
         Assert.Equal(2, Regex.Matches(admin.Html, "NewButton delbtn").Count)
     End Sub
 
-    Private Shared Function Upload(ByVal site As Site, ByVal bytes As Byte(), ByVal name As String, ByVal ext As String) As String
-        Return site.PageMethod("UploadImage", "{""data"":""" & Convert.ToBase64String(bytes) & """,""ext"":""" & ext & """,""filereal"":""C:\\fakepath\\" & name & """,""ptno"":""P1002"",""ptname"":""Anita Das""}")
+    Private Shared Function Upload(ByVal site As Site, ByVal bytes As Byte(), ByVal name As String, ByVal ext As String, ByVal ticket As String) As String
+        Return site.PageMethod("UploadImage", "{""data"":""" & Convert.ToBase64String(bytes) & """,""ext"":""" & ext & """,""filereal"":""C:\\fakepath\\" & name & """,""ptno"":""P1002"",""ptname"":""Anita Das"",""TktSlNo"":""" & ticket & """}")
     End Function
 
     Private Shared Function StoredFiles() As String()
@@ -52,7 +59,7 @@ Public Class NoteAndFileTests
         Dim site As New Site("ADMIN")
         site.Open("KH10000004")
         Dim bytes As Byte() = {137, 80, 78, 71, 13, 10, 26, 10, 0, 255}
-        Dim number As String = Regex.Match(Upload(site, bytes, "lab scan.png", "png"), """value"":""(\d+)""").Groups(1).Value
+        Dim number As String = Regex.Match(Upload(site, bytes, "lab scan.png", "png", "KH10000004"), """value"":""(\d+)""").Groups(1).Value
         Dim stored As String = StoredFiles().Single()
         Assert.EndsWith("_labscan.png.png", stored)
         Assert.Equal(bytes, File.ReadAllBytes(stored))
@@ -69,13 +76,17 @@ Public Class NoteAndFileTests
         Assert.Equal(0L, Site.Scalar("select count(*) from crm_ticket_attachment where ct_slno = 'KH10000004'"))
         site.Click("btnUpload")
         Assert.DoesNotContain("<a href=", site.Html)
+        ' A record whose file is already gone from the store is deleted too.
+        Dim gone As Integer = Site.Scalar("insert into crm_ticket_attachment (ct_slno, cac_filename, cac_filetype) values ('KH10000004', 'P1002_AnitaDas_01122026101500_gone.pdf.pdf', 'pdf') returning ca_slno")
+        Assert.Equal("{""d"":""Success""}", site.PageMethod("DeleteImage", "{""imageName"":""P1002_AnitaDas_01122026101500_gone.pdf.pdf"",""ptno"":""P1002"",""vpath"":"""",""attslno"":""" & gone & """}"))
+        Assert.Equal(0L, Site.Scalar("select count(*) from crm_ticket_attachment where ct_slno = 'KH10000004'"))
     End Sub
 
     <Fact>
     Public Sub AFileTypeThatSettingsDoNotAllowIsRefused()
         Dim site As New Site("ADMIN")
         site.Open("KH10000006")
-        Assert.Equal("{""d"":{""value"":""""}}", Upload(site, {77, 90}, "tool.exe", "exe"))
+        Assert.Equal("{""d"":{""value"":""""}}", Upload(site, {77, 90}, "tool.exe", "exe", "KH10000006"))
         Assert.Equal(0L, Site.Scalar("select count(*) from crm_ticket_attachment where ct_slno = 'KH10000006'"))
         Assert.DoesNotContain(StoredFiles(), Function(f) f.EndsWith(".exe"))
     End Sub

@@ -74,6 +74,8 @@ Public Class PageTests
     Public Sub ANoteIsSavedAndAnEmptyNoteIsRefused()
         Dim site As New Site("AGENT2")
         site.Open("KH10000005")
+        ' Another user opens another ticket meanwhile: this user's notes still go to KH10000005.
+        Call New Site("ADMIN").Open("KH10000008")
         site.Click("btSave", Fields("txtNotes", ""))
         Assert.Contains("ShowError('Warning','Please enter notes ')", site.Html)
         Assert.Equal(0L, Site.Scalar("select count(*) from crm_ticket_notes where ct_slno = 'KH10000005'"))
@@ -106,6 +108,17 @@ Public Class PageTests
         Assert.Equal("KH10000002", site.Text("divTicketNo"))
         site.Click("btnBack")
         Assert.Contains("CloseTicket();", site.Html)
+        ' Numbers keep their leading zeros; Previous stops at the first ticket, Next at the last.
+        Site.Scalar("insert into crm_ticket (ct_slno, mh_code, tsc_subject, sg_code) values ('KH00000011', 'KH', 'Old one', 1), ('KH00000012', 'KH', 'Old two', 1) on conflict do nothing")
+        site.Open("KH00000011")
+        site.Click("btnNext")
+        Assert.Equal("KH00000012", site.Text("divTicketNo"))
+        site.Click("btnPrevious")
+        site.Click("btnPrevious")
+        Assert.Equal("KH00000011", site.Text("divTicketNo"))
+        site.Open("KH10000008")
+        site.Click("btnNext")
+        Assert.Equal("KH10000008", site.Text("divTicketNo"))
     End Sub
 
 End Class

@@ -5,7 +5,7 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 Imports Npgsql
 
-' The page keeps the open ticket in shared fields: one browser at a time.
+' The tests share one database and one FTP store: one test at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>One browser on the running site (127.0.0.1:8080), signed in through the stand-in sign-in.</summary>

@@ -47,6 +47,15 @@ Namespace Cylaza.Sysatro.CAS.Domain
                             "left join crm_request_type r on r.cr_code = t.cr_code where t.ct_slno = @slno", "@slno", ticketSlNo)
         End Function
 
+        ''' <summary>The highest and the lowest ticket number of the hospital (its code leads the number): Next and Previous stop there.</summary>
+        Public Function GetLastTicketSlno(ByVal hoCode As String) As String
+            Return Scalar("select max(ct_slno) from crm_ticket where ct_slno like @ho", "@ho", hoCode & "%").ToString()
+        End Function
+
+        Public Function GetFirstTicketSlno(ByVal hoCode As String) As String
+            Return Scalar("select min(ct_slno) from crm_ticket where ct_slno like @ho", "@ho", hoCode & "%").ToString()
+        End Function
+
         ''' <summary>Assigns an unassigned ticket to the agent; False when it has an agent already.</summary>
         Public Function PickupTicket(ByVal ticket As CrmTickets) As Boolean
             Return Execute("update crm_ticket set ctc_agentuscode = @agent where ct_slno = @slno and ctc_agentuscode is null",
