@@ -591,7 +591,7 @@ Partial Public Class CRMPickupTicket
 
                 End If
                 If usermenudetails.Select("CMENU_UNIQUEID='ALLOW_SEND_REPLAY_TICKETS'").Count() > 0 Then
-                    CType(txtNotes, WebControl).Enabled = True
+                    txtNotes.Enabled = True
                     btSave.Enabled = True
                 End If
             End If
@@ -610,7 +610,7 @@ Partial Public Class CRMPickupTicket
         ddlIssueNature.Enabled = False
         btnCancel.Disabled = True
 
-        CType(txtNotes, WebControl).Enabled = False
+        txtNotes.Enabled = False
         btSave.Enabled = False
 
         btnUpdate1.Disabled = True
