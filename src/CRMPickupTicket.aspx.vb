@@ -617,24 +617,24 @@ Partial Public Class CRMPickupTicket
         btnUpdate2.Disabled = True
     End Sub
     Public Function GetNextTicketSlno(ByVal tktSlno As String) As String
-        Dim pits As String = ""
-        pits = tktSlno.Substring(2, 8)
+        Dim slno As String = ""
+        slno = tktSlno.Substring(2, 8)
         Dim nextNo As String = ""
-        nextNo = CStr(CInt(pits) + 1).PadLeft(pits.Length, "0"c)
-        pits = nextNo
+        nextNo = CStr(CInt(slno) + 1).PadLeft(slno.Length, "0"c)
+        slno = nextNo
         Dim noLength As Integer = nextNo.Length
-        pits = Session("HoCode") & pits
-        Return pits
+        slno = Session("HoCode") & slno
+        Return slno
     End Function
 
     Public Function GetPreviousTicketSlno(ByVal tktSlno As String) As String
-        Dim pits As String = ""
-        pits = tktSlno.Substring(2, 8)
+        Dim slno As String = ""
+        slno = tktSlno.Substring(2, 8)
         Dim prevNo As String = ""
-        prevNo = CStr(CInt(pits) - 1).PadLeft(pits.Length, "0"c)
-        pits = prevNo
-        pits = Session("HoCode") & pits
-        Return pits
+        prevNo = CStr(CInt(slno) - 1).PadLeft(slno.Length, "0"c)
+        slno = prevNo
+        slno = Session("HoCode") & slno
+        Return slno
     End Function
     Protected Function TrimString(ByVal Val As Object, ByVal _len As Integer) As String
         If IsDBNull(Val) Then Return ""
