@@ -140,7 +140,6 @@ Partial Public Class CRMPickupTicket
     End Sub
     Public Sub FillAgents(Optional ByRef GroupCode As Integer = 0)
         Dim _Agents As DataTable
-        Dim _grpSlno As Integer = 0
         _Agents = _crmBll.GetCrmAgents(GroupCode)
         If Not IsNothing(_Agents) And _Agents.Rows.Count > 0 Then
             ddlAgent.DataSource = _Agents
@@ -168,7 +167,6 @@ Partial Public Class CRMPickupTicket
         Dim cri As New Criteria
         bussLst = bussBll.Retrieve(cri)(0)
         If Not bussLst.CentralHospital Then
-            Dim intHoCode As Object = Session("HoCode")
             ddlHospital.Enabled = False
             Dim ds As DataTable
             ds = bussBll.RetrieveAsDt
@@ -439,7 +437,6 @@ Partial Public Class CRMPickupTicket
         Try
             Dim _dtNotes As New DataTable
             Dim dic As New Dictionary(Of String, String)
-            Dim sb As New System.Text.StringBuilder
             _dtNotes = New Cylaza.Sysatro.CAS.Domain.CrmBLL().GetTicketNotes(TktSlNo, NoteSlNo)
             If Not IsNothing(_dtNotes) And _dtNotes.Rows.Count > 0 Then
                 dic.Add("Notes", _dtNotes.Rows(0)("CNC_NOTES").ToString())
@@ -622,7 +619,6 @@ Partial Public Class CRMPickupTicket
         Dim nextNo As String = ""
         nextNo = CStr(CInt(slno) + 1).PadLeft(slno.Length, "0"c)
         slno = nextNo
-        Dim noLength As Integer = nextNo.Length
         slno = Session("HoCode") & slno
         Return slno
     End Function
@@ -753,7 +749,6 @@ Partial Public Class CRMPickupTicket
     Protected Sub btnUpload_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnUpload.Click
         LoadAttachments()
         Dim updPath As String = Server.MapPath("Temp/")
-        Dim extension As String = ""
         Dim filepaths As String() = Directory.GetFiles(updPath, hdnPatId.Value.Trim & "_*")
         Dim FilePath As String
         For Each FilePath In filepaths
@@ -966,7 +961,6 @@ Partial Public Class CRMPickupTicket
             End If
             Return True
         Catch ex As System.Net.WebException
-            Dim errResponse As FtpWebResponse = ex.Response
             Dim _genFun As New GenFunction
             _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
             Throw
